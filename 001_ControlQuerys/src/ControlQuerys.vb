@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.Text
-Imports TextBoxPersonalizado
+Imports TextBoxControl
 
 Public Class ControlQuerys
 
@@ -81,12 +81,12 @@ Public Class ControlQuerys
         strQuery.Append(" ( ")
 
         Dim lobjBoxText As Control = New Control
-        Dim lobjBoxTextCtl, lobjBoxTextPer As TextBoxPersonalizado.TextBoxPersonalizado
+        Dim lobjBoxTextCtl, lobjBoxTextPer As TextBoxControl.TextBoxControl
 
         'Insert DBField
         For Each lobjBoxText In Form.ActiveForm.Controls
-            If lobjBoxText.ProductName.StartsWith("TextBoxPersonalizado") Then
-                lobjBoxTextCtl = New TextBoxPersonalizado.TextBoxPersonalizado
+            If lobjBoxText.ProductName.StartsWith("TextBoxControl") Then
+                lobjBoxTextCtl = New TextBoxControl.TextBoxControl
                 lobjBoxTextCtl = lobjBoxText
                 'Get only if DBField and ControlAssociated <> nothing and same Control
                 If lobjBoxTextCtl.DBField <> Nothing And lobjBoxTextCtl.ControlAssociated = Me.Name Then
@@ -109,8 +109,8 @@ Public Class ControlQuerys
 
         'Insert DBValues
         For Each lobjBoxText In Form.ActiveForm.Controls
-            If lobjBoxText.ProductName.StartsWith("TextBoxPersonalizado") Then
-                lobjBoxTextPer = New TextBoxPersonalizado.TextBoxPersonalizado
+            If lobjBoxText.ProductName.StartsWith("TextBoxControl") Then
+                lobjBoxTextPer = New TextBoxControl.TextBoxControl
                 lobjBoxTextPer = lobjBoxText
                 'Get only if DBField and ControlAssociated <> nothing and same Control
                 If lobjBoxTextPer.DBField <> Nothing And lobjBoxTextPer.ControlAssociated = Me.Name Then
