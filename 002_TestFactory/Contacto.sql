@@ -1,0 +1,4 @@
+CREATE TABLE Contacto (
+    NombreCompleto NVARCHAR(100) NOT NULL PRIMARY KEY,
+    Email NVARCHAR(100)
+);
