@@ -255,7 +255,9 @@ Public Class ButtonsControl
         Dim DatabaseFieldPK As String = Nothing
         Dim KeyValuePK As String = Nothing
 
-        For Each contrlCOLLECTION In Windows.Forms.Form.ActiveForm.Controls
+        ' The confirmation box has only just closed, and no form may be active yet, so the fields
+        ' come from the form that holds this control.
+        For Each contrlCOLLECTION In Me.ParentForm.Controls
             If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
                 txtBox = contrlCOLLECTION
