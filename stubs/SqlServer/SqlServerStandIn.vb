@@ -28,7 +28,8 @@ Module SqlServerStandIn
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
         Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        Call New Thread(Sub() AnswerBrowser(port)) With {.IsBackground = True}.Start()
+        Dim udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 1434))
+        Call New Thread(Sub() AnswerBrowser(udp, port)) With {.IsBackground = True}.Start()
         Console.WriteLine("SQL Server stand-in: TDS on 127.0.0.1:" & port & ", browser on UDP 1434")
         Do
             Dim client = listener.AcceptTcpClient()
@@ -40,8 +41,7 @@ Module SqlServerStandIn
     ''' SQL Server Browser: a request 0x04 + instance name + 0 is answered with 0x05, the body's
     ''' length and "tcp;PORT;;".
     ''' </summary>
-    Private Sub AnswerBrowser(port As Integer)
-        Dim udp As New UdpClient(New IPEndPoint(IPAddress.Loopback, 1434))
+    Private Sub AnswerBrowser(udp As UdpClient, port As Integer)
         Dim body = Encoding.ASCII.GetBytes("tcp;" & port & ";;")
         Do
             Dim from As IPEndPoint = Nothing
