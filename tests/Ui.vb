@@ -20,8 +20,8 @@ Module Ui
 
     ''' <summary>
     ''' Closes the last form and runs a new one on the one UI thread, as the program runs its form,
-    ''' so that message boxes have it as their owner; then waits until it is the active form,
-    ''' which the buttons read.
+    ''' so that message boxes have it as their owner; then waits until it is the active form, the one
+    ''' that the user works in.
     ''' </summary>
     Function Open(Of F As {Form, New})() As F
         If uiThread Is Nothing Then
@@ -50,6 +50,20 @@ Module Ui
                       Return Form.ActiveForm Is shown
                   End Function)
         Return shown
+    End Function
+
+    ''' <summary>
+    ''' Shows another form and waits until it is the active one, as when the user turns to another
+    ''' window.
+    ''' </summary>
+    Function ShowAnother() As Form
+        Dim other As Form = Nothing
+        OnUi(Sub()
+                 other = New Form()
+                 other.Show()
+             End Sub)
+        WaitUntil(Function() Form.ActiveForm Is other)
+        Return other
     End Function
 
     Function Find(Of C As Control)(parent As Control, name As String) As C

@@ -53,7 +53,7 @@ Public Class ControlQuerys
 
         If (Me.bnInsert.InvokeRequired) Then
             Dim d As New CreateButtonCallback(AddressOf ButtonCreateFunction)
-            Me.Invoke(d, New Object() {Me.Text})
+            Me.Invoke(d, New Object() {desicion})
         Else
             Me.bnInsert.Enabled = desicion
         End If
@@ -84,7 +84,9 @@ Public Class ControlQuerys
         Dim lobjBoxTextCtl, lobjBoxTextPer As TextBoxControl.TextBoxControl
 
         'Insert DBField
-        For Each lobjBoxText In Form.ActiveForm.Controls
+        ' The fields come from the form that holds this control, as the user may have turned to
+        ' another window, so that another form or none is active.
+        For Each lobjBoxText In Me.ParentForm.Controls
             If lobjBoxText.ProductName.StartsWith("TextBoxControl") Then
                 lobjBoxTextCtl = New TextBoxControl.TextBoxControl
                 lobjBoxTextCtl = lobjBoxText
@@ -108,7 +110,7 @@ Public Class ControlQuerys
         Dim lobjParams As New List(Of SqlParameter)
 
         'Insert DBValues
-        For Each lobjBoxText In Form.ActiveForm.Controls
+        For Each lobjBoxText In Me.ParentForm.Controls
             If lobjBoxText.ProductName.StartsWith("TextBoxControl") Then
                 lobjBoxTextPer = New TextBoxControl.TextBoxControl
                 lobjBoxTextPer = lobjBoxText
@@ -117,8 +119,9 @@ Public Class ControlQuerys
                     strQuery.Append("@p" & lintParam.ToString() & ",")
                     ' Placeholders @p0, @p1... line up with the columns because this loop walks
                     ' the same controls, in the same order and with the same filter, as the column
-                    ' loop. Appending "" turns a Nothing value into an empty string.
-                    lobjParams.Add(New SqlParameter("@p" & lintParam.ToString(), CObj(lobjBoxTextPer.TextboxValue & "")))
+                    ' loop. Appending "" turns a Nothing value into an empty string. The text box is
+                    ' read on the UI thread that owns it.
+                    lobjParams.Add(New SqlParameter("@p" & lintParam.ToString(), CObj(Me.Invoke(New Func(Of String)(Function() lobjBoxTextPer.TextboxValue)) & "")))
                     lintParam += 1
                 End If
             End If
@@ -139,8 +142,11 @@ Public Class ControlQuerys
             cmd.Parameters.AddRange(lobjParams.ToArray())
 
             cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             MsgBox("Se cargo el registro satisfactoriamente")
 
         End If
@@ -148,6 +154,8 @@ Public Class ControlQuerys
     End Sub
 
     Private Sub BackgroundWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker.RunWorkerCompleted
+
+        If Not e.Error Is Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical)
 
         ButtonCreateFunction(True)
 

@@ -74,7 +74,7 @@ Public Class ButtonsControl
     Private Sub ButtonCreateFunction(ByVal desicion As Boolean)
         If bnInsert.InvokeRequired Then
             Dim d As New CreateButtonCallback(AddressOf ButtonCreateFunction)
-            Me.Invoke(d, New Object() {Me.Text})
+            Me.Invoke(d, New Object() {desicion})
         Else
             bnInsert.Enabled = desicion
         End If
@@ -84,7 +84,7 @@ Public Class ButtonsControl
     Private Sub ButtonDeleteFunction(ByVal desicion As Boolean)
         If bnDelete.InvokeRequired Then
             Dim d As New DeleteButtonCallback(AddressOf ButtonDeleteFunction)
-            Me.Invoke(d, New Object() {Me.Text})
+            Me.Invoke(d, New Object() {desicion})
         Else
             bnDelete.Enabled = desicion
         End If
@@ -117,10 +117,10 @@ Public Class ButtonsControl
         sbInsert.Append(DBTable)
         sbInsert.Append(" ( ")
         Dim contrlCOLLECTION As New Control()
-        ' The loop runs on the worker thread and reads Form.ActiveForm at that moment, so it
-        ' collects fields from whichever form has focus when the work starts. Form.ActiveForm is
-        ' Nothing when no form of the application is active.
-        For Each contrlCOLLECTION In Windows.Forms.Form.ActiveForm.Controls
+        ' The loops run on the worker thread and take the fields from the form that holds this
+        ' control, since the user may have turned to another window by then, so that another form
+        ' or none is active.
+        For Each contrlCOLLECTION In Me.ParentForm.Controls
             If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
                 txtBox = contrlCOLLECTION
@@ -140,7 +140,7 @@ Public Class ButtonsControl
         sbInsert.Append(" ( ")
         ' This loop must visit the same controls in the same order as the column loop above, so
         ' the Nth column lines up with @pN.
-        For Each contrlCOLLECTION In Windows.Forms.Form.ActiveForm.Controls
+        For Each contrlCOLLECTION In Me.ParentForm.Controls
             If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
                 txtBox = contrlCOLLECTION
@@ -149,8 +149,8 @@ Public Class ButtonsControl
                     ' insertValues(N); with three linked fields this writes "@p0,@p1,@p2".
                     sbInsert.Append("@p" & insertValues.Count & ",")
                     ' Concatenating "" turns a Nothing value into an empty string before it is
-                    ' stored.
-                    insertValues.Add(txtBox.TextboxValue & "")
+                    ' stored. The text box is read on the UI thread that owns it.
+                    insertValues.Add(Me.Invoke(New Func(Of String)(Function() txtBox.TextboxValue)) & "")
                 End If
             End If
         Next
@@ -160,7 +160,7 @@ Public Class ButtonsControl
 
         'SELECT
         sbSelect.Append("SELECT ")
-        For Each contrlCOLLECTION In Windows.Forms.Form.ActiveForm.Controls
+        For Each contrlCOLLECTION In Me.ParentForm.Controls
             If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
                 txtBox = contrlCOLLECTION
@@ -176,7 +176,7 @@ Public Class ButtonsControl
 
         Dim DatabaseFieldPK As String = Nothing
         Dim KeyValuePK As String = Nothing
-        For Each contrlCOLLECTION In Windows.Forms.Form.ActiveForm.Controls
+        For Each contrlCOLLECTION In Me.ParentForm.Controls
             If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
                 txtBox = contrlCOLLECTION
@@ -186,7 +186,7 @@ Public Class ButtonsControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name _
                 And txtBox.Name = vPK Then
                     DatabaseFieldPK = txtBox.DBField
-                    KeyValuePK = txtBox.TextboxValue
+                    KeyValuePK = Me.Invoke(New Func(Of String)(Function() txtBox.TextboxValue))
                     Exit For
                 End If
             End If
@@ -208,21 +208,23 @@ Public Class ButtonsControl
                 Cmd.Parameters.AddWithValue("@p" & i, insertValues(i))
             Next
             dbConnection.Open()
+            Try
+                sqlAdp.SelectCommand.ExecuteNonQuery()
+                Dim sqlDt As New DataTable()
+                sqlAdp.Fill(sqlDt)
+                ' Any existing row with the same key stops the insert; the connection is closed
+                ' before leaving.
+                If sqlDt.Rows.Count <> 0 Then
+                    MsgBox("El registro ya esta cargado con la llave primaria")
+                    dbConnection.Close()
+                    Exit Sub
+                End If
 
-            sqlAdp.SelectCommand.ExecuteNonQuery()
-            Dim sqlDt As New DataTable()
-            sqlAdp.Fill(sqlDt)
-            ' Any existing row with the same key stops the insert; the connection is closed before
-            ' leaving.
-            If sqlDt.Rows.Count <> 0 Then
-                MsgBox("El registro ya esta cargado con la llave primaria")
+                Cmd.ExecuteNonQuery()
+                MsgBox("Se cargo el registro satisfactoriamente")
+            Finally
                 dbConnection.Close()
-                Exit Sub
-            End If
-
-            Cmd.ExecuteNonQuery()
-            MsgBox("Se cargo el registro satisfactoriamente")
-            dbConnection.Close()
+            End Try
         End If
 
         dbConnection.Dispose()
@@ -232,11 +234,14 @@ Public Class ButtonsControl
     End Sub
 
     ''' <summary>
-    ''' Runs after DoWork ends, whether it finished or threw, so the button is always re-enabled.
+    ''' Runs after DoWork ends, whether it finished or threw, so the button is always re-enabled;
+    ''' an error is shown.
     ''' </summary>
     Private Sub BackgroundWorker_RunWorkerCompleted(ByVal sender As System.Object, _
                                                     ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) _
                                                     Handles BackgroundWorkerINSERT.RunWorkerCompleted
+
+        If Not e.Error Is Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical)
 
         ButtonCreateFunction(True)
 
@@ -264,7 +269,7 @@ Public Class ButtonsControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name _
                 And txtBox.Name = vPK Then
                     DatabaseFieldPK = txtBox.DBField
-                    KeyValuePK = txtBox.TextboxValue
+                    KeyValuePK = Me.Invoke(New Func(Of String)(Function() txtBox.TextboxValue))
                     Exit For
                 End If
             End If
@@ -280,8 +285,11 @@ Public Class ButtonsControl
             ' found.
             Cmd.Parameters.AddWithValue("@pk", KeyValuePK & "")
             dbConnection.Open()
-            Cmd.ExecuteNonQuery()
-            dbConnection.Close()
+            Try
+                Cmd.ExecuteNonQuery()
+            Finally
+                dbConnection.Close()
+            End Try
         End If
         dbConnection.Dispose()
         sbDELETE = Nothing
@@ -301,6 +309,7 @@ Public Class ButtonsControl
     Private Sub BackgroundWorkerDELETE_RunWorkerCompleted(ByVal sender As System.Object, _
                                                           ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) _
                                                           Handles BackgroundWorkerDELETE.RunWorkerCompleted
+        If Not e.Error Is Nothing Then MsgBox(e.Error.Message, MsgBoxStyle.Critical)
         ButtonDeleteFunction(True)
     End Sub
 End Class
