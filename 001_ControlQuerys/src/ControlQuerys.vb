@@ -119,9 +119,8 @@ Public Class ControlQuerys
                     strQuery.Append("@p" & lintParam.ToString() & ",")
                     ' Placeholders @p0, @p1... line up with the columns because this loop walks
                     ' the same controls, in the same order and with the same filter, as the column
-                    ' loop. Appending "" turns a Nothing value into an empty string. The text box is
-                    ' read on the UI thread that owns it.
-                    lobjParams.Add(New SqlParameter("@p" & lintParam.ToString(), CObj(Me.Invoke(New Func(Of String)(Function() lobjBoxTextPer.TextboxValue)) & "")))
+                    ' loop. Appending "" turns a Nothing value into an empty string.
+                    lobjParams.Add(New SqlParameter("@p" & lintParam.ToString(), CObj(lobjBoxTextPer.TextboxValue & "")))
                     lintParam += 1
                 End If
             End If

@@ -149,8 +149,8 @@ Public Class ButtonsControl
                     ' insertValues(N); with three linked fields this writes "@p0,@p1,@p2".
                     sbInsert.Append("@p" & insertValues.Count & ",")
                     ' Concatenating "" turns a Nothing value into an empty string before it is
-                    ' stored. The text box is read on the UI thread that owns it.
-                    insertValues.Add(Me.Invoke(New Func(Of String)(Function() txtBox.TextboxValue)) & "")
+                    ' stored.
+                    insertValues.Add(txtBox.TextboxValue & "")
                 End If
             End If
         Next
@@ -186,7 +186,7 @@ Public Class ButtonsControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name _
                 And txtBox.Name = vPK Then
                     DatabaseFieldPK = txtBox.DBField
-                    KeyValuePK = Me.Invoke(New Func(Of String)(Function() txtBox.TextboxValue))
+                    KeyValuePK = txtBox.TextboxValue
                     Exit For
                 End If
             End If
@@ -212,11 +212,10 @@ Public Class ButtonsControl
                 sqlAdp.SelectCommand.ExecuteNonQuery()
                 Dim sqlDt As New DataTable()
                 sqlAdp.Fill(sqlDt)
-                ' Any existing row with the same key stops the insert; the connection is closed
+                ' Any existing row with the same key stops the insert; Finally closes the connection
                 ' before leaving.
                 If sqlDt.Rows.Count <> 0 Then
                     MsgBox("El registro ya esta cargado con la llave primaria")
-                    dbConnection.Close()
                     Exit Sub
                 End If
 
@@ -269,7 +268,7 @@ Public Class ButtonsControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name _
                 And txtBox.Name = vPK Then
                     DatabaseFieldPK = txtBox.DBField
-                    KeyValuePK = Me.Invoke(New Func(Of String)(Function() txtBox.TextboxValue))
+                    KeyValuePK = txtBox.TextboxValue
                     Exit For
                 End If
             End If

@@ -33,6 +33,9 @@ Public Class TextBoxControl
     System.ComponentModel.Category("My Properties - TextBox")> _
     Public Property TextboxValue() As String
         Get
+            ' The button controls read it from their background workers, so it is read on the UI
+            ' thread that owns the text box.
+            If textbox.InvokeRequired Then Return CStr(Me.Invoke(New Func(Of String)(Function() textbox.Text)))
             Return textbox.Text
         End Get
         Set(ByVal value As String)
