@@ -116,14 +116,14 @@ Public Class ButtonsControl
         sbInsert.Append(" INSERT INTO ")
         sbInsert.Append(DBTable)
         sbInsert.Append(" ( ")
-        Dim contrlCOLLECTION As New Control()
+        Dim formControl As New Control()
         ' The loops run on the worker thread and take the fields from the form that holds this
         ' control, since the user may have turned to another window by then, so that another form
         ' or none is active.
-        For Each contrlCOLLECTION In Me.ParentForm.Controls
-            If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
+        For Each formControl In Me.ParentForm.Controls
+            If formControl.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = contrlCOLLECTION
+                txtBox = formControl
                 ' Only fields linked to this control by name are taken, so several button controls
                 ' on one form each handle their own fields.
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name Then
@@ -140,10 +140,10 @@ Public Class ButtonsControl
         sbInsert.Append(" ( ")
         ' This loop must visit the same controls in the same order as the column loop above, so
         ' the Nth column lines up with @pN.
-        For Each contrlCOLLECTION In Me.ParentForm.Controls
-            If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
+        For Each formControl In Me.ParentForm.Controls
+            If formControl.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = contrlCOLLECTION
+                txtBox = formControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name Then
                     ' Placeholder names come from the list count before Add, so each @pN matches
                     ' insertValues(N); with three linked fields this writes "@p0,@p1,@p2".
@@ -160,10 +160,10 @@ Public Class ButtonsControl
 
         'SELECT
         sbSelect.Append("SELECT ")
-        For Each contrlCOLLECTION In Me.ParentForm.Controls
-            If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
+        For Each formControl In Me.ParentForm.Controls
+            If formControl.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = contrlCOLLECTION
+                txtBox = formControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name Then
                     sbSelect.Append(txtBox.DBField & ",")
                 End If
@@ -176,10 +176,10 @@ Public Class ButtonsControl
 
         Dim DatabaseFieldPK As String = Nothing
         Dim KeyValuePK As String = Nothing
-        For Each contrlCOLLECTION In Me.ParentForm.Controls
-            If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
+        For Each formControl In Me.ParentForm.Controls
+            If formControl.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = contrlCOLLECTION
+                txtBox = formControl
                 ' The key control is matched by its control Name against PrimaryKey, not by
                 ' DBField, and the first match wins. With no match DatabaseFieldPK stays Nothing
                 ' and no column name is written before "=@pk".
@@ -236,7 +236,7 @@ Public Class ButtonsControl
     ''' Runs after DoWork ends, whether it finished or threw, so the button is always re-enabled;
     ''' an error is shown.
     ''' </summary>
-    Private Sub BackgroundWorker_RunWorkerCompleted(ByVal sender As System.Object, _
+    Private Sub BackgroundWorkerINSERT_RunWorkerCompleted(ByVal sender As System.Object, _
                                                     ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) _
                                                     Handles BackgroundWorkerINSERT.RunWorkerCompleted
 
@@ -255,16 +255,16 @@ Public Class ButtonsControl
         sbDELETE.Append(" DELETE FROM ")
         sbDELETE.Append(DBTable)
         sbDELETE.Append(" WHERE ")
-        Dim contrlCOLLECTION As New Control()
+        Dim formControl As New Control()
         Dim DatabaseFieldPK As String = Nothing
         Dim KeyValuePK As String = Nothing
 
         ' The confirmation box has only just closed, and no form may be active yet, so the fields
         ' come from the form that holds this control.
-        For Each contrlCOLLECTION In Me.ParentForm.Controls
-            If contrlCOLLECTION.ProductName.StartsWith("TextBoxControl") Then
+        For Each formControl In Me.ParentForm.Controls
+            If formControl.ProductName.StartsWith("TextBoxControl") Then
                 Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = contrlCOLLECTION
+                txtBox = formControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name _
                 And txtBox.Name = vPK Then
                     DatabaseFieldPK = txtBox.DBField

@@ -1,6 +1,6 @@
 Public Class TextBoxControl
 
-    Private str As String
+    Private vControlAssociated As String
     Private vCampoBD As String
 
     <System.ComponentModel.Category("My Properties - Label"), _
@@ -102,10 +102,10 @@ Public Class TextBoxControl
     Public Property ControlAssociated() As String
         Get
             ' Only stored here; nothing in this class reads it.
-            Return str
+            Return vControlAssociated
         End Get
         Set(ByVal value As String)
-            str = value
+            vControlAssociated = value
         End Set
     End Property
 
@@ -121,7 +121,7 @@ Public Class TextBoxControl
         End Set
     End Property
 
-    Private Sub TextBox1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textbox.GotFocus
+    Private Sub textbox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textbox.GotFocus
         ' Entering the box clears the error icon and message, so they show only until the field is
         ' entered again.
         img.Visible = False
@@ -129,7 +129,7 @@ Public Class TextBoxControl
         textbox.BackColor = System.Drawing.Color.LightSteelBlue
     End Sub
 
-    Private Sub TextBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textbox.LostFocus
+    Private Sub textbox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles textbox.LostFocus
         ' VB compares a String to Nothing as to the empty string, so only a zero-length Text
         ' counts as empty; spaces alone pass.
         If textbox.Text <> Nothing Then
