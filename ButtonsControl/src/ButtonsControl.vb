@@ -116,14 +116,13 @@ Public Class ButtonsControl
         sbInsert.Append(" INSERT INTO ")
         sbInsert.Append(DBTable)
         sbInsert.Append(" ( ")
-        Dim formControl As New Control()
+        Dim formControl As Control
         ' The loops run on the worker thread and take the fields from the form that holds this
         ' control, since the user may have turned to another window by then, so that another form
         ' or none is active.
         For Each formControl In Me.ParentForm.Controls
             If formControl.ProductName.StartsWith("TextBoxControl") Then
-                Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = formControl
+                Dim txtBox As TextBoxControl.TextBoxControl = formControl
                 ' Only fields linked to this control by name are taken, so several button controls
                 ' on one form each handle their own fields.
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name Then
@@ -142,8 +141,7 @@ Public Class ButtonsControl
         ' the Nth column lines up with @pN.
         For Each formControl In Me.ParentForm.Controls
             If formControl.ProductName.StartsWith("TextBoxControl") Then
-                Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = formControl
+                Dim txtBox As TextBoxControl.TextBoxControl = formControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name Then
                     ' Placeholder names come from the list count before Add, so each @pN matches
                     ' insertValues(N); with three linked fields this writes "@p0,@p1,@p2".
@@ -162,8 +160,7 @@ Public Class ButtonsControl
         sbSelect.Append("SELECT ")
         For Each formControl In Me.ParentForm.Controls
             If formControl.ProductName.StartsWith("TextBoxControl") Then
-                Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = formControl
+                Dim txtBox As TextBoxControl.TextBoxControl = formControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name Then
                     sbSelect.Append(txtBox.DBField & ",")
                 End If
@@ -178,8 +175,7 @@ Public Class ButtonsControl
         Dim KeyValuePK As String = Nothing
         For Each formControl In Me.ParentForm.Controls
             If formControl.ProductName.StartsWith("TextBoxControl") Then
-                Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = formControl
+                Dim txtBox As TextBoxControl.TextBoxControl = formControl
                 ' The key control is matched by its control Name against PrimaryKey, not by
                 ' DBField, and the first match wins. With no match DatabaseFieldPK stays Nothing
                 ' and no column name is written before "=@pk".
@@ -255,7 +251,7 @@ Public Class ButtonsControl
         sbDELETE.Append(" DELETE FROM ")
         sbDELETE.Append(DBTable)
         sbDELETE.Append(" WHERE ")
-        Dim formControl As New Control()
+        Dim formControl As Control
         Dim DatabaseFieldPK As String = Nothing
         Dim KeyValuePK As String = Nothing
 
@@ -263,8 +259,7 @@ Public Class ButtonsControl
         ' come from the form that holds this control.
         For Each formControl In Me.ParentForm.Controls
             If formControl.ProductName.StartsWith("TextBoxControl") Then
-                Dim txtBox As New TextBoxControl.TextBoxControl()
-                txtBox = formControl
+                Dim txtBox As TextBoxControl.TextBoxControl = formControl
                 If txtBox.DBField <> Nothing And txtBox.ControlAssociated = Me.Name _
                 And txtBox.Name = vPK Then
                     DatabaseFieldPK = txtBox.DBField

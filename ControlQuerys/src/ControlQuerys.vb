@@ -80,7 +80,7 @@ Public Class ControlQuerys
         strQuery.Append(Me.DBTable)
         strQuery.Append(" ( ")
 
-        Dim lobjBoxText As Control = New Control
+        Dim lobjBoxText As Control
         Dim lobjBoxTextCtl, lobjBoxTextPer As TextBoxControl.TextBoxControl
 
         'Insert DBField
@@ -88,7 +88,6 @@ Public Class ControlQuerys
         ' another window, so that another form or none is active.
         For Each lobjBoxText In Me.ParentForm.Controls
             If lobjBoxText.ProductName.StartsWith("TextBoxControl") Then
-                lobjBoxTextCtl = New TextBoxControl.TextBoxControl
                 lobjBoxTextCtl = lobjBoxText
                 'Get only if DBField and ControlAssociated <> nothing and same Control
                 If lobjBoxTextCtl.DBField <> Nothing And lobjBoxTextCtl.ControlAssociated = Me.Name Then
@@ -112,7 +111,6 @@ Public Class ControlQuerys
         'Insert DBValues
         For Each lobjBoxText In Me.ParentForm.Controls
             If lobjBoxText.ProductName.StartsWith("TextBoxControl") Then
-                lobjBoxTextPer = New TextBoxControl.TextBoxControl
                 lobjBoxTextPer = lobjBoxText
                 'Get only if DBField and ControlAssociated <> nothing and same Control
                 If lobjBoxTextPer.DBField <> Nothing And lobjBoxTextPer.ControlAssociated = Me.Name Then
@@ -120,7 +118,7 @@ Public Class ControlQuerys
                     ' Placeholders @p0, @p1... line up with the columns because this loop walks
                     ' the same controls, in the same order and with the same filter, as the column
                     ' loop. Appending "" turns a Nothing value into an empty string.
-                    lobjParams.Add(New SqlParameter("@p" & lintParam.ToString(), CObj(lobjBoxTextPer.TextboxValue & "")))
+                    lobjParams.Add(New SqlParameter("@p" & lintParam.ToString(), lobjBoxTextPer.TextboxValue & ""))
                     lintParam += 1
                 End If
             End If
